@@ -130,24 +130,24 @@ Module PrintUtils
     ' order
     Dim direction As String = Nothing
     Select Case order
-      Case FormPrintSelect.OPT_ORDER.N : direction = "n"
-      Case FormPrintSelect.OPT_ORDER.S : direction = "t"
+      Case FormPrintSelect.OPT_ORDER.optOrderByNumber : direction = "n"
+      Case FormPrintSelect.OPT_ORDER.optOrderByName : direction = "t"
     End Select
 
     ' mode
     Select Case mode
 
-      Case FormPrintSelect.OPT_PRINT.LIST
+      Case FormPrintSelect.OPT_PRINT.optPrintAllSubstances
 
         printMode = PRINT_MODE.modeList
         printDataView = getDataview(String.Empty, direction)
 
-      Case FormPrintSelect.OPT_PRINT.SUBSTANCE
+      Case FormPrintSelect.OPT_PRINT.optPrintEricSubst
 
         printMode = PRINT_MODE.modeSubst
         printDataView = getDataview(String.Empty, direction)
 
-      Case FormPrintSelect.OPT_PRINT.ERI
+      Case FormPrintSelect.OPT_PRINT.optPrintEric
 
         printMode = PRINT_MODE.modeEric
 
@@ -169,7 +169,7 @@ Module PrintUtils
         eriList = CType(alResult.ToArray(GetType(String)), String())
         alResult = Nothing
 
-      Case FormPrintSelect.OPT_PRINT.SELECTED
+      Case FormPrintSelect.OPT_PRINT.optPrintSelEric
 
         printMode = PRINT_MODE.modeEric
         Dim drvTmp As DataView = getDataview(searchStr, "r")
@@ -188,7 +188,7 @@ Module PrintUtils
         eriList = CType(alResult.ToArray(GetType(String)), String())
         alResult = Nothing
 
-      Case FormPrintSelect.OPT_PRINT.SELECTEDSUBST
+      Case FormPrintSelect.OPT_PRINT.optPrintSelEricSubst
 
         printMode = PRINT_MODE.modeSubst
         printDataView = getDataview(searchStr, direction)
