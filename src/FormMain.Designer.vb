@@ -423,7 +423,6 @@ Partial Class FormMain
 		Me.Controls.Add(Me.cbHIN)
 		Me.Controls.Add(Me.Panel1)
 		Me.Controls.Add(Me.Panel2)
-		Me.Enabled = False
 		Me.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
 		Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
 		Me.Menu = Me.MainMenu

@@ -64,8 +64,8 @@ Public Class FormMain
 		m_isDataLoaded = True
 		
 		btnSearch.Enabled = True
-		' The designer starts the form disabled, and it is enabled only here, once the data is
-		' loaded.
+		' Timer1_Tick disables the form once it is shown, and it is enabled only here, once the
+		' data is loaded.
 		Me.Enabled = True
 		
 	End Sub
@@ -553,6 +553,9 @@ Public Class FormMain
 	''' </summary>
 	Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
 		Timer1.Enabled = False
+		' Disabled here rather than in the designer: under Mono the controls of a form created
+		' disabled never take mouse input, even after the form is enabled.
+		Me.Enabled = False
 		setStatus(Language.getInterfaceString(150))
 		initData()
 	End Sub
