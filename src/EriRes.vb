@@ -363,8 +363,9 @@ Friend Class EriRes
         Dim ts As New DataGridTableStyle
         ' Must equal the table name "ts", or the grid ignores this style.
         ts.MappingName = "ts"
-        ' An unmapped zero-width column keeps the leading column hidden.
-        initGridColumn(ts, "", "", 0)
+        ' A zero-width column keeps the leading column hidden. It is mapped to the title id, as
+        ' Mono fails on a second header click (sorting) when a column is unmapped.
+        initGridColumn(ts, "i", "", 0)
         initGridColumn(ts, "n", Language.getInterfaceString(63), 35)
         initGridColumn(ts, "tr", Language.getInterfaceString(79), 165)
         initGridColumn(ts, "h", Language.getInterfaceString(80), 26)

@@ -51,6 +51,13 @@ Public Class FormMain
 	Private Sub initDataCont()
 		setStatus(Language.getInterfaceString(174))
 		dvSearch = EriRes.initSubstances(dgSearch)
+		' A click in a cell hands the input to the column's text box, so the second click of a
+		' double-click and the keys after it arrive there instead of at the grid.
+		Dim dtg As DataGridTextBoxColumn
+		For Each dtg In dgSearch.TableStyles(0).GridColumnStyles
+			AddHandler dtg.TextBox.MouseDown, AddressOf dgSearch_MouseDown
+			AddHandler dtg.TextBox.KeyUp, AddressOf dgSearch_KeyUp
+		Next
 		dvSearch.AllowEdit = False
 		dvSearch.AllowNew = False
 		
@@ -336,6 +343,9 @@ Public Class FormMain
 		Catch ex As Exception
 			MsgBox("frmMain.doSearch " & ex.ToString)
 		End Try
+		' Mono's grid does not always follow a new filter, so the view is bound to it anew.
+		dgSearch.DataSource = Nothing
+		dgSearch.DataSource = dvSearch
 		m_lastSearchString = rowFilterCriteria
 		
 		foundRecords = dvSearch.Count
@@ -525,6 +535,26 @@ Public Class FormMain
 		m_FormCard.dataRowView = dvSearch.Item(dgSearch.CurrentCell.RowNumber)
 		m_FormCard.Visible = True
 		m_FormCard.BringToFront()
+	End Sub
+	
+	''' <summary>
+	''' A second press on the same row within the double-click time opens its card. The first press
+	''' lands on the grid, the second on the text box that the first one opened in the cell.
+	''' </summary>
+	Private Sub dgSearch_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles dgSearch.MouseDown
+		Dim cell As DataGridCell = dgSearch.CurrentCell
+		If sender Is dgSearch Then
+			Dim ht As DataGrid.HitTestInfo = dgSearch.HitTest(e.X, e.Y)
+			If ht.Type <> DataGrid.HitTestType.Cell Then Exit Sub
+			cell = New DataGridCell(ht.Row, ht.Column)
+		End If
+		If cell.RowNumber = m_dgSearchFirstClickCell.RowNumber AndAlso Environment.TickCount - m_dgSearchFirstClickTime <= SystemInformation.DoubleClickTime Then
+			m_dgSearchFirstClickTime = 0
+			showCard()
+		Else
+			m_dgSearchFirstClickTime = Environment.TickCount
+			m_dgSearchFirstClickCell = cell
+		End If
 	End Sub
 	
 	Private Sub dgSearch_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles dgSearch.KeyUp
