@@ -47,6 +47,9 @@ Friend Module Harness
             cd.SetData("error", ex.ToString)
         Finally
             stopProgram()
+            ' Mono writes registry changes to disk on a timer; the next start reads the disk.
+            Dim k As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(REG_PATH)
+            If k IsNot Nothing Then k.Flush()
         End Try
     End Sub
 
@@ -65,7 +68,8 @@ Friend Module Harness
         programThread.SetApartmentState(ApartmentState.STA)
         programThread.IsBackground = True
         programThread.Start()
-        waitFor(Function() FormMain.mainform IsNot Nothing AndAlso FormMain.mainform.IsHandleCreated, "main form")
+        ' Until the form knows its thread, Invoke would run a call on the calling thread.
+        waitFor(Function() FormMain.mainform IsNot Nothing AndAlso FormMain.mainform.IsHandleCreated AndAlso FormMain.mainform.InvokeRequired, "main form")
     End Sub
 
     ''' <summary>
@@ -162,6 +166,14 @@ Friend Module Harness
     Function status() As String
         Return CType(main("sb"), StatusBar).Panels(0).Text
     End Function
+
+    ''' <summary>
+    ''' Clicks the mouse on point p of control c, through the X server as a user does.
+    ''' </summary>
+    Sub click(ByVal c As Control, ByVal p As Point, Optional ByVal times As Integer = 1)
+        Dim screen As Point = CType(ui(Function() c.PointToScreen(p)), Point)
+        Process.Start("xdotool", String.Format("mousemove --sync {0} {1} click --repeat {2} --delay 80 1", screen.X, screen.Y, times)).WaitForExit()
+    End Sub
 
     ''' <summary>
     ''' Raises a key's KeyUp on c, as when the user releases that key in it.

@@ -14,9 +14,7 @@ Public Class StartTests
         Assert.Equal("Ready", status())
         Assert.Equal(9, CType(main("cbNumber"), ComboBox).Items.Count)
         ' The form takes real mouse input once loaded: a click on Find Now with no criterion.
-        Dim find As Control = main("btnSearch")
-        Dim p As Point = CType(ui(Function() find.PointToScreen(New Point(find.Width \ 2, find.Height \ 2))), Point)
-        Process.Start("xdotool", String.Format("mousemove --sync {0} {1} click 1", p.X, p.Y)).WaitForExit()
+        click(main("btnSearch"), New Point(20, 10))
         waitFor(Function() status() = "Please select at least one search criterion", "a click on Find Now")
     End Sub
 
