@@ -635,6 +635,8 @@ Public Class FormMain
 					.Icon = New FormUtil().Icon
 					.Text = Language.getInterfaceString(95)
 					.Name = "PrintPreviewDialog"
+					' Manual, or showing the dialog moves it away from its saved place.
+					.StartPosition = FormStartPosition.Manual
 					Utils.loadForm(preview)
 					.ShowDialog()
 					Utils.saveForm(preview)
@@ -681,8 +683,10 @@ Public Class FormMain
 				'we use only for this motive
 				bMetric = System.Globalization.RegionInfo.CurrentRegion.IsMetric
 			End Try
+			' Only the Windows dialog misreads the margins; Mono's dialog converts them itself.
+			If Environment.OSVersion.Platform <> PlatformID.Win32NT Then bMetric = False
 			
-			' Margins are held in hundredths of an inch, but on metric systems the dialog reads
+			' Margins are held in hundredths of an inch, but on metric systems the Windows dialog reads
 			' them as tenths of a millimetre, so they are scaled before showing: 100 (one inch)
 			' becomes 254, shown as 25.4 mm. Cancel scales them back below.
 			If bMetric Then

@@ -33,11 +33,11 @@ Partial Public Class FormPrintSelect
     ''' Setting DialogResult closes the modal dialog. Print and Preview both return OK.
     ''' </summary>
     Private Sub cmdPrint_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdPrint.Click
+        doPrint = True
         DialogResult = DialogResult.OK
     End Sub
 
     Private Sub cmdCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCancel.Click
-        doPrint = True
         DialogResult = DialogResult.Cancel
     End Sub
 

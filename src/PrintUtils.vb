@@ -45,6 +45,10 @@ Module PrintUtils
   Private brushTextRed As New SolidBrush(CType(IIf(blackWhiteCard, Color.Black, Color.Red), Color))
   Private brushTextDarkBlue As New SolidBrush(CType(IIf(blackWhiteCard, Color.Black, Color.DarkBlue), Color))
 
+  ' Text drawn in a layout rectangle is not clipped to it: under Mono a printer page reports an
+  ' empty clip, and clipped text would not print at all.
+  Private formatNoClip As New StringFormat(StringFormatFlags.NoClip)
+
   ' indents in the substance headers
   Private indentHeaderValue As Single = 120
   Private Const indent0 As Integer = 3
@@ -326,7 +330,10 @@ Module PrintUtils
 
     ' Margins and Bounds are in hundredths of an inch, the default unit of the print Graphics, so
     ' a column width of 50 is half an inch.
-    Dim bounds As Rectangle = settings.Bounds
+    ' The page is taken from the paper size, turned for landscape: Mono's Bounds leave out the
+    ' margins, which would then count twice.
+    Dim bounds As New Rectangle(0, 0, settings.PaperSize.Width, settings.PaperSize.Height)
+    If settings.Landscape Then bounds = New Rectangle(0, 0, bounds.Height, bounds.Width)
     pageLeft = marginLeft
     pageHeight = bounds.Height - marginBottom - marginTop
     pageRight = bounds.Width - marginRight
@@ -482,7 +489,7 @@ Module PrintUtils
         If .columnMapping = "d" Then
           sVal = CType(IIf(Len(sVal) > 0, default1, ""), String)
         End If
-        e.Graphics.DrawString(Join(splitString(e.Graphics, sVal, fontText, r.Width), vbCrLf), fontText, brushText, r)
+        e.Graphics.DrawString(Join(splitString(e.Graphics, sVal, fontText, r.Width), vbCrLf), fontText, brushText, r, formatNoClip)
       End With
     Next
 
@@ -510,7 +517,7 @@ Module PrintUtils
         Else
           r.Width = pageRight - r.X
         End If
-        e.Graphics.DrawString(.columnName, fontTextBold, brushText, r)
+        e.Graphics.DrawString(.columnName, fontTextBold, brushText, r, formatNoClip)
       End With
     Next
 
