@@ -104,11 +104,16 @@ Friend Module Harness
     ''' Runs f on the program's thread and returns its result.
     ''' </summary>
     Function ui(ByVal f As Func(Of Object)) As Object
-        Return FormMain.mainform.Invoke(f)
+        Dim r As IAsyncResult = FormMain.mainform.BeginInvoke(f)
+        If Not r.AsyncWaitHandle.WaitOne(TIMEOUT_MS * 2) Then Throw New TimeoutException("the program's thread does not answer")
+        Return FormMain.mainform.EndInvoke(r)
     End Function
 
     Sub ui(ByVal a As Action)
-        FormMain.mainform.Invoke(a)
+        ui(Function()
+               a()
+               Return Nothing
+           End Function)
     End Sub
 
     ''' <summary>

@@ -134,9 +134,9 @@ Public Class SearchTests
         click(grid, cell(1), 2)
         Dim text As String = cardText()
         Assert.StartsWith("Substance" & vbTab & "SODIUM HYDROXIDE SOLUTION", text)
-        For Each part As String In {"UN number" & vbTab & "1824", "Hazard identification number" & vbTab & "80", "ADR label" & vbTab & "8",
-                                    "Classification code" & vbTab & "C5", "Packing group" & vbTab & "II", "Response code" & vbTab & "8-2",
-                                    "Default card" & vbTab & "Yes", "EMERGENCY RESPONSE INTERVENTION CARD", "CORROSIVE SUBSTANCE, ALKALINE",
+        For Each part As String In {"UN No." & vbTab & "1824", "HIN" & vbTab & "80", "ADR label" & vbTab & "8",
+                                    "Classification code" & vbTab & "C5", "Packing group" & vbTab & "II", "ERIC" & vbTab & "8-2",
+                                    "Def." & vbTab & "Yes", "EMERGENCY RESPONSE INTERVENTION CARD", "CORROSIVE SUBSTANCE, ALKALINE",
                                     "1. Characteristics", "Reacts violently with acids and gives off heat.", "5. First aid"}
             Assert.Contains(part, text)
         Next
@@ -148,7 +148,7 @@ Public Class SearchTests
         keyUp(CType(ui(Function() grid.Controls.OfType(Of TextBox).First(Function(t) t.Visible)), Control), Keys.Return)
         text = cardText()
         Assert.Contains("SODIUM HYDROXIDE, SOLID", text)
-        Assert.Contains("Default card" & vbTab & vbLf, text.Replace(vbCr, ""))
+        Assert.Contains("Def." & vbTab & vbLf, text.Replace(vbCr, ""))
         Assert.Contains("Classification code" & vbTab & "C6", text)
         ' Two clicks on a header sort the grid one way and back.
         ui(Sub() card.Close())
@@ -219,7 +219,7 @@ Public Class SearchTests
         ' label, and anything else a sentence grouped by its second character.
         Assert.Equal("T301,A100,A311,A312,B100,B311,C100,C101,D100,D311,D312,E100,E101", EriRes.getString("3-1"))
         Assert.Equal("FLAMMABLE LIQUID", EriRes.getString("T301"))
-        Assert.Equal("Response code", EriRes.getString("_ERIC"))
+        Assert.Equal("ERIC", EriRes.getString("_ERIC"))
         Assert.Equal("Corrosive liquid that gives off irritating fumes.", EriRes.getString("A811"))
         Assert.Equal(String.Empty, EriRes.getString("A1"))
         Assert.Null(EriRes.getString("T999"))
