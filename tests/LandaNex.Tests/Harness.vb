@@ -23,7 +23,9 @@ Friend Module Harness
         d.SetData("class", testClass.AssemblyQualifiedName)
         d.SetData("scenario", scenario)
         d.SetData("fresh", fresh)
+        Dim cwd As String = Directory.GetCurrentDirectory()
         d.DoCallBack(AddressOf enterDomain)
+        Directory.SetCurrentDirectory(cwd)
         Dim err As String = CStr(d.GetData("error"))
         Try
             AppDomain.Unload(d)
@@ -188,13 +190,13 @@ Friend Module Harness
     End Sub
 
     ''' <summary>
-    ''' The menu item of the main form whose text, less its ampersand, is text.
+    ''' The menu item of the main form at path, each text matched less its ampersand and case.
     ''' </summary>
     Function menu(ByVal ParamArray path() As String) As MenuItem
         Dim items As Menu.MenuItemCollection = FormMain.mainform.Menu.MenuItems
         Dim item As MenuItem = Nothing
         For Each p As String In path
-            item = items.Cast(Of MenuItem).First(Function(m) m.Text.Replace("&", "") = p)
+            item = items.Cast(Of MenuItem).First(Function(m) String.Equals(m.Text.Replace("&", ""), p, StringComparison.OrdinalIgnoreCase))
             items = item.MenuItems
         Next
         Return item
