@@ -625,6 +625,8 @@ Public Class FormMain
 		'doPrint determines if the window is displayed or not
 		Try
 			If printdoc Then
+				' Mono's preview leaves its own controller on the document, so the printer's is set.
+				pDoc.PrintController = New System.Drawing.Printing.StandardPrintController
 				pDoc.Print()
 			Else
 				'print preview

@@ -154,10 +154,23 @@ Public Class PrintTests
         startProgram()
         waitLoaded()
         Dim dir As String = Path.Combine(Environment.GetEnvironmentVariable("HOME"), "PDF")
-        Dim before As Integer = If(Directory.Exists(dir), Directory.GetFiles(dir, "*.pdf").Length, 0)
+        ' A preview before does not keep the printer from getting the pages.
+        choose("optPrintAllEric", button:="cmdPreview")
+        Dim pv As Form = waitForm("PrintPreviewDialog")
+        ' Drawn as on the screen, so the preview makes its pages.
+        ui(Sub() pv.Refresh())
+        ui(Sub() pv.Close())
+        ' Jobs of earlier tests are done first, so the next new file is this job's.
+        waitFor(Function() run("lpstat", "-o").Trim() = "", "an empty print queue")
+        Threading.Thread.Sleep(1000)
+        Dim before As String() = If(Directory.Exists(dir), Directory.GetFiles(dir, "*.pdf"), New String() {})
         choose("optPrintComplSubst")
-        waitFor(Function() Directory.Exists(dir) AndAlso Directory.GetFiles(dir, "*.pdf").Length > before, "a PDF from the printer")
-        Dim pdf As String = Directory.GetFiles(dir, "*.pdf").OrderBy(Function(f) IO.File.GetLastWriteTime(f)).Last()
+        Dim pdf As String = Nothing
+        waitFor(Function()
+                    pdf = If(Directory.Exists(dir), Directory.GetFiles(dir, "*.pdf").Except(before).FirstOrDefault(), Nothing)
+                    Return pdf IsNot Nothing
+                End Function, "a PDF from the printer")
+        waitFor(Function() run("lpstat", "-o").Trim() = "", "the job done")
         Threading.Thread.Sleep(500)
         assertInOrder(pages(pdf)(0), "UN No.", "1005", "AMMONIA, ANHYDROUS", "1978", "PROPANE")
     End Sub
