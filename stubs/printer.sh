@@ -1,7 +1,7 @@
 #!/usr/bin/env bash
 # Stand-in for a printer (a device, not rebuilt here): installs Debian's CUPS with its PDF printer,
-# starts cupsd and makes a default queue "PDF" that writes each print job as a PDF file
-# (into /var/spool/cups-pdf/ANONYMOUS, or ~/PDF for a named user). Run as root; safe to run again.
+# starts cupsd and makes a default queue "PDF" that writes each print job as a PDF file into
+# ~/PDF of the user who prints. Run as root; safe to run again.
 set -e
 if ! command -v cupsd >/dev/null || [ ! -e /usr/lib/cups/backend/cups-pdf ]; then
   apt-get update -q
