@@ -1,5 +1,4 @@
 Imports System.IO.Compression
-Imports System.Reflection
 Imports System.Text
 
 Public Class LanguageTests
