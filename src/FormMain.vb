@@ -624,9 +624,10 @@ Public Class FormMain
 		
 		'doPrint determines if the window is displayed or not
 		Try
+			' Mono's preview leaves its own controller on the document, and the printer and the
+			' next preview would both use it, so each print starts from the standard one.
+			pDoc.PrintController = New System.Drawing.Printing.StandardPrintController
 			If printdoc Then
-				' Mono's preview leaves its own controller on the document, so the printer's is set.
-				pDoc.PrintController = New System.Drawing.Printing.StandardPrintController
 				pDoc.Print()
 			Else
 				'print preview

@@ -120,6 +120,19 @@ Public Class PrintTests
         Next
     End Sub
 
+    ''' <summary>
+    ''' Waits until the preview shows a page on the screen: white among the grey of its page area.
+    ''' </summary>
+    Private Shared Sub waitForPage(ByVal pv As PrintPreviewDialog)
+        Dim area As Rectangle = CType(ui(Function() pv.PrintPreviewControl.RectangleToScreen(pv.PrintPreviewControl.ClientRectangle)), Rectangle)
+        waitFor(Function()
+                    Using bmp As New Bitmap(area.Width, area.Height), g As Graphics = Graphics.FromImage(bmp)
+                        g.CopyFromScreen(area.Location, Point.Empty, area.Size)
+                        Return Enumerable.Range(0, area.Height \ 4).Any(Function(y) bmp.GetPixel(area.Width \ 2, y * 4).ToArgb() = Color.White.ToArgb())
+                    End Using
+                End Function, "a page in the preview")
+    End Sub
+
     <Fact>
     Public Sub PreviewShowsTheDocumentAndKeepsItsPlace()
         runStart(GetType(PrintTests), NameOf(preview_))
@@ -134,6 +147,8 @@ Public Class PrintTests
             Assert.Equal("Prinodor LandaNex Offline - Print Preview", CStr(ui(Function() pv.Text)))
             Assert.Same(FormMain.mainform.pDoc, pv.Document)
             Assert.NotNull(ui(Function() pv.Icon))
+            ' Each preview of a run shows its pages, not only the first.
+            waitForPage(pv)
             If size > 0 Then
                 ui(Sub() pv.Bounds = New Rectangle(30, 40, size, size))
             Else
