@@ -57,6 +57,7 @@ Public Class FormMain
 		For Each dtg In dgSearch.TableStyles(0).GridColumnStyles
 			AddHandler dtg.TextBox.MouseDown, AddressOf dgSearch_MouseDown
 			AddHandler dtg.TextBox.KeyUp, AddressOf dgSearch_KeyUp
+			AddHandler dtg.TextBox.PreviewKeyDown, AddressOf dgSearchTextBox_PreviewKeyDown
 		Next
 		dvSearch.AllowEdit = False
 		dvSearch.AllowNew = False
@@ -569,6 +570,14 @@ Public Class FormMain
 			Case Else
 				dgSearch.Select(dgSearch.CurrentCell.RowNumber)
 		End Select
+	End Sub
+	
+	''' <summary>
+	''' Mono's grid takes Return from the cell's text box before the box raises KeyDown or KeyUp, so
+	''' Return is handed on to dgSearch_KeyUp as the key goes down.
+	''' </summary>
+	Private Sub dgSearchTextBox_PreviewKeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.PreviewKeyDownEventArgs)
+		If e.KeyCode = Keys.Return Then dgSearch_KeyUp(sender, New KeyEventArgs(e.KeyData))
 	End Sub
 	
 	Private Sub dgSearch_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles dgSearch.LostFocus

@@ -190,6 +190,14 @@ Friend Module Harness
     End Sub
 
     ''' <summary>
+    ''' Presses and releases a key, named as X names it (e.g. Return), in the window that has the
+    ''' focus, through the X server as a user does.
+    ''' </summary>
+    Sub key(ByVal name As String)
+        Process.Start("xdotool", "key " & name).WaitForExit()
+    End Sub
+
+    ''' <summary>
     ''' The menu item of the main form at path, each text matched less its ampersand and case.
     ''' </summary>
     Function menu(ByVal ParamArray path() As String) As MenuItem

@@ -143,9 +143,10 @@ Public Class SearchTests
         Assert.DoesNotContain("Move the casualty", text)
         ui(Sub() card.Close())
         Assert.False(CBool(ui(Function() card.Visible)))
-        ' A click on the row of 1823, then Enter in the cell it opened.
+        ' A click on the row of 1823, then Return a while later.
         click(grid, cell(0))
-        keyUp(CType(ui(Function() grid.Controls.OfType(Of TextBox).First(Function(t) t.Visible)), Control), Keys.Return)
+        Threading.Thread.Sleep(1000)
+        key("Return")
         text = cardText()
         Assert.Contains("SODIUM HYDROXIDE, SOLID", text)
         Assert.Contains("Def." & vbTab & vbLf, text.Replace(vbCr, ""))
