@@ -573,11 +573,17 @@ Public Class FormMain
 	End Sub
 	
 	''' <summary>
-	''' Mono's grid takes Return from the cell's text box before the box raises KeyDown or KeyUp, so
-	''' Return is handed on to dgSearch_KeyUp as the key goes down.
+	''' Mono's grid takes Return and Escape from the cell's text box before the box raises KeyDown or
+	''' KeyUp or the form sees them, so as the key goes down Return is handed on to dgSearch_KeyUp and
+	''' Escape presses the form's cancel button, New Search.
 	''' </summary>
 	Private Sub dgSearchTextBox_PreviewKeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.PreviewKeyDownEventArgs)
 		If e.KeyCode = Keys.Return Then dgSearch_KeyUp(sender, New KeyEventArgs(e.KeyData))
+		If e.KeyData = Keys.Escape Then
+			Me.CancelButton.PerformClick()
+			' Mono leaves the focus in the hidden grid, where no key reaches a field.
+			cbName.Focus()
+		End If
 	End Sub
 	
 	Private Sub dgSearch_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles dgSearch.LostFocus

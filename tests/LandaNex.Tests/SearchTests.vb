@@ -107,12 +107,21 @@ Public Class SearchTests
         For Each field As String In {"cbName", "cbNumber", "cbHIN", "cbLabel", "cbERIC"}
             Assert.Equal("", CStr(ui(Function() main(field).Text)))
         Next
-        ' Escape presses New Search, the form's cancel button.
+        ' Escape in the result grid presses New Search, the form's cancel button, and the keys after
+        ' it reach Name; so too after a click on a row.
         search(number:="1203")
         Assert.Equal("1203", found())
-        ui(Sub() GetType(Form).GetMethod("ProcessDialogKey", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(FormMain.mainform, New Object() {Keys.Escape}))
-        Assert.Equal("", found())
+        key("Escape")
+        waitFor(Function() found() = "", "the result to go")
         Assert.Equal("", CStr(ui(Function() main("cbNumber").Text)))
+        key("s o d Return")
+        waitFor(Function() found() = "1823,1824", "the search typed in Name")
+        Dim grid As DataGrid = CType(main("dgSearch"), DataGrid)
+        click(grid, CType(ui(Function() grid.GetCellBounds(1, 2).Location + New Size(20, 5)), Point))
+        Threading.Thread.Sleep(1000)
+        key("Escape")
+        waitFor(Function() found() = "", "the result to go after a click on a row")
+        Assert.Equal("", CStr(ui(Function() main("cbName").Text)))
     End Sub
 
     <Fact>
