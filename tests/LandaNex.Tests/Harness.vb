@@ -120,10 +120,11 @@ Friend Module Harness
 
     ''' <summary>
     ''' Starts a on the program's thread without waiting, for an action that opens a modal dialog.
+    ''' The result tells when a has returned: after its dialog and what follows it.
     ''' </summary>
-    Sub uiAsync(ByVal a As Action)
-        FormMain.mainform.BeginInvoke(a)
-    End Sub
+    Function uiAsync(ByVal a As Action) As IAsyncResult
+        Return FormMain.mainform.BeginInvoke(a)
+    End Function
 
     Function openForms() As Form()
         Return CType(ui(Function() Application.OpenForms.Cast(Of Form).ToArray()), Form())

@@ -6,17 +6,19 @@ Public Class PrintTests
     Private Shared ReadOnly psFile As String = Path.Combine(Path.GetTempPath(), "landanex-test.ps")
 
     ''' <summary>
-    ''' Opens File > Print..., picks a print choice and an order, and presses a button.
+    ''' Opens File > Print..., picks a print choice and an order, and presses a button. The result
+    ''' tells when the menu's work is done.
     ''' </summary>
-    Private Shared Sub choose(ByVal choice As String, Optional ByVal order As String = "optOrderUN", Optional ByVal button As String = "cmdPrint")
-        uiAsync(Sub() menu("File", "Print...").PerformClick())
+    Private Shared Function choose(ByVal choice As String, Optional ByVal order As String = "optOrderUN", Optional ByVal button As String = "cmdPrint") As IAsyncResult
+        Dim done As IAsyncResult = uiAsync(Sub() menu("File", "Print...").PerformClick())
         Dim dlg As Form = waitForm("FormPrintSelect")
         ui(Sub()
                CType(control(dlg, choice), RadioButton).Checked = True
                CType(control(dlg, order), RadioButton).Checked = True
                CType(control(dlg, button), Button).PerformClick()
            End Sub)
-    End Sub
+        Return done
+    End Function
 
     Private Shared Function run(ByVal cmd As String, ByVal args As String) As String
         Dim p As Process = Process.Start(New ProcessStartInfo(cmd, args) With {.UseShellExecute = False, .RedirectStandardOutput = True})
@@ -46,10 +48,8 @@ Public Class PrintTests
                FormMain.mainform.pDoc.PrinterSettings.PrintToFile = True
                FormMain.mainform.pDoc.PrinterSettings.PrintFileName = psFile
            End Sub)
-        choose(choice, order)
-        ' The print runs on the program's thread before this call gets its turn.
-        ui(Sub()
-           End Sub)
+        Dim done As IAsyncResult = choose(choice, order)
+        waitFor(Function() done.IsCompleted, "the print")
         Return pages(psFile)
     End Function
 
@@ -96,9 +96,8 @@ Public Class PrintTests
         assertInOrder(String.Join("", p), "HYDROCHLORIC ACID", "SODIUM HYDROXIDE SOLUTION", "SODIUM HYDROXIDE, SOLID", "SULPHURIC ACID")
         ' Cancel prints nothing.
         IO.File.Delete(psFile)
-        choose("optPrintComplSubst", button:="cmdCancel")
-        ui(Sub()
-           End Sub)
+        Dim cancelled As IAsyncResult = choose("optPrintComplSubst", button:="cmdCancel")
+        waitFor(Function() cancelled.IsCompleted, "the dialog closed")
         Assert.False(IO.File.Exists(psFile))
     End Sub
 
@@ -142,7 +141,7 @@ Public Class PrintTests
         startProgram()
         waitLoaded()
         For Each size As Integer In {500, 0}
-            choose("optPrintAllEric", button:="cmdPreview")
+            Dim shown As IAsyncResult = choose("optPrintAllEric", button:="cmdPreview")
             Dim pv As PrintPreviewDialog = CType(waitForm("PrintPreviewDialog"), PrintPreviewDialog)
             Assert.Equal("Prinodor LandaNex Offline - Print Preview", CStr(ui(Function() pv.Text)))
             Assert.Same(FormMain.mainform.pDoc, pv.Document)
@@ -155,7 +154,8 @@ Public Class PrintTests
                 Assert.Equal(New Rectangle(30, 40, 500, 500), CType(ui(Function() pv.Bounds), Rectangle))
             End If
             ui(Sub() pv.Close())
-            waitFor(Function() Not openForms().Contains(pv), "preview closed")
+            ' Its place is saved once the preview is closed.
+            waitFor(Function() shown.IsCompleted, "preview closed")
         Next
         Assert.Equal("500", Utils.getSetting("PrintPreviewDialog.width"))
     End Sub
@@ -197,12 +197,14 @@ Public Class PrintTests
     End Sub
 
     Private Shared Function setupDialog(ByVal left As String, ByVal button As String) As Margins
-        uiAsync(Sub() menu("File", "Print Setup...").PerformClick())
+        Dim done As IAsyncResult = uiAsync(Sub() menu("File", "Print Setup...").PerformClick())
         Dim dlg As Form = waitForm("DialogForm")
         ui(Sub()
                control(dlg, "textbox_left").Text = left
                CType(control(dlg, button), Button).PerformClick()
            End Sub)
+        ' The margins are saved once the dialog is closed.
+        waitFor(Function() done.IsCompleted, "page setup closed")
         Return CType(ui(Function() FormMain.mainform.pDoc.DefaultPageSettings.Margins.Clone()), Margins)
     End Function
 
