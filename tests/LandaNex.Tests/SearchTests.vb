@@ -122,6 +122,19 @@ Public Class SearchTests
         key("Escape")
         waitFor(Function() found() = "", "the result to go after a click on a row")
         Assert.Equal("", CStr(ui(Function() main("cbName").Text)))
+        ' When another substance takes the clicked row, no cell's text box is left showing old text:
+        ' each shown box stands in a row and holds its column's text of that row.
+        key("s Return")
+        waitFor(Function() found() = "1823,1824,1830", "the search after the click")
+        Assert.Equal("", CStr(ui(Function()
+                                     Dim wrong As String = ""
+                                     For Each column As DataGridTextBoxColumn In grid.TableStyles(0).GridColumnStyles
+                                         Dim box As TextBox = column.TextBox
+                                         Dim ht As DataGrid.HitTestInfo = grid.HitTest(box.Left, box.Top)
+                                         If box.Visible AndAlso (ht.Type <> DataGrid.HitTestType.Cell OrElse CStr(grid(ht.Row, grid.TableStyles(0).GridColumnStyles.IndexOf(column))) <> box.Text) Then wrong &= box.Text & ";"
+                                     Next
+                                     Return wrong
+                                 End Function)))
     End Sub
 
     <Fact>
