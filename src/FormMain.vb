@@ -344,8 +344,9 @@ Public Class FormMain
 		Catch ex As Exception
 			MsgBox("frmMain.doSearch " & ex.ToString)
 		End Try
-		' Mono's grid does not always follow a new filter, so the view is bound to it anew. It would
-		' leave the text box that a click opened in a cell standing with its old text, so that box goes first.
+		' Mono's grid does not always follow a new filter, so the view is bound to it anew. Mono would
+		' leave the text box that a click opened in a cell on the screen with its old text, so the
+		' boxes are hidden first.
 		For Each dtg As DataGridTextBoxColumn In dgSearch.TableStyles(0).GridColumnStyles
 			dtg.TextBox.Hide()
 		Next
