@@ -381,6 +381,9 @@ Module PrintUtils
 
       Case PRINT_MODE.modeEric
 
+        ' A search that no longer matches any row leaves no response code: the page stays empty.
+        If eriList.Length = 0 Then Exit Select
+
         If currentStringIndex = 0 Then
 
           ' print header
@@ -409,6 +412,8 @@ Module PrintUtils
         End If
 
       Case PRINT_MODE.modeSubst
+
+        If printDataView.Count = 0 Then Exit Select
 
         If currentStringIndex = 0 Then
 

@@ -116,6 +116,11 @@ Public Class LanguageTests
         Assert.Equal("1823", SearchTests.found())
         SearchTests.search(name:="SALZS")
         Assert.Equal("1789", SearchTests.found())
+        ' Back in English the search matches no row, and the selected choices print an empty page.
+        choose("Data Language", "English")
+        Assert.Equal({""}, PrintTests.printed("optPrintSelEric"))
+        Assert.Equal({""}, PrintTests.printed("optPrintSelEricSubst"))
+        choose("Data Language", "Deutsch")
     End Sub
 
     Private Shared Sub dataKept_()

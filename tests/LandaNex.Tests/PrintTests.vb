@@ -42,7 +42,7 @@ Public Class PrintTests
     ''' <summary>
     ''' Prints a choice through the dialog's Print button into a file and returns its pages.
     ''' </summary>
-    Private Shared Function printed(ByVal choice As String, Optional ByVal order As String = "optOrderUN") As String()
+    Friend Shared Function printed(ByVal choice As String, Optional ByVal order As String = "optOrderUN") As String()
         IO.File.Delete(psFile)
         ui(Sub()
                FormMain.mainform.pDoc.PrinterSettings.PrintToFile = True
