@@ -224,9 +224,6 @@ Module PrintUtils
       Return empty
     End If
 
-    ' Lines after the first are never wrapped narrower than 100.
-    If widthLine < 100 Then widthLine = 100
-
     Dim arrLine As String() = Split(s, vbCrLf)
     ' use only first line, others are appended
     Dim word As String() = Split(Trim(arrLine(0)))

@@ -254,10 +254,10 @@ Public Class PrintTests
         Using bmp As New Bitmap(10, 10), g As Graphics = Graphics.FromImage(bmp), f As New Font(FontFamily.GenericSansSerif, 10)
             Dim w As Integer = CInt(g.MeasureString("alpha beta", f).Width) + 2
             Dim wrap = Function(s As String, first As Integer) CType(split.Invoke(Nothing, New Object() {g, s, f, w, first}), String())
-            Assert.Equal({"alpha beta", "gamma delta", "epsilon"}, wrap("alpha beta gamma delta epsilon", 0))
-            Assert.Equal({"alpha", "beta gamma", "delta"}, wrap("alpha beta gamma delta", CInt(g.MeasureString("alpha", f).Width) + 2))
+            Assert.Equal({"alpha beta", "gamma", "delta", "epsilon"}, wrap("alpha beta gamma delta epsilon", 0))
+            Assert.Equal({"alpha", "beta", "gamma", "delta"}, wrap("alpha beta gamma delta", CInt(g.MeasureString("alpha", f).Width) + 2))
             Assert.Equal({"", "alpha beta", "gamma"}, wrap("alpha beta gamma", 5))
-            Assert.Equal({"alpha", "beta gamma"}, wrap("alpha" & vbCrLf & "beta gamma", 0))
+            Assert.Equal({"alpha", "beta", "gamma"}, wrap("alpha" & vbCrLf & "beta gamma", 0))
             Assert.Equal({""}, wrap("", 0))
         End Using
     End Sub
