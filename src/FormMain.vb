@@ -711,7 +711,7 @@ Public Class FormMain
 			
 			' Margins are held in hundredths of an inch, but on metric systems the Windows dialog reads
 			' them as tenths of a millimetre, so they are scaled before showing: 100 (one inch)
-			' becomes 254, shown as 25.4 mm. Cancel scales them back below.
+			' becomes 254, shown as 25.4 mm. Unless the dialog ends with OK, they are scaled back below.
 			If bMetric Then
 				'convert to mm.
 				.PageSettings.Margins.Top *= 2.54
@@ -724,14 +724,8 @@ Public Class FormMain
 				If .ShowDialog() = DialogResult.OK Then
 					pDoc.DefaultPageSettings = .PageSettings
 					Utils.saveMargins("pdoc", pDoc.DefaultPageSettings.Margins)
-				Else
-					If bMetric Then
-						'convert back in 1/100 per inch
-						.PageSettings.Margins.Top /= 2.54
-						.PageSettings.Margins.Bottom /= 2.54
-						.PageSettings.Margins.Left /= 2.54
-						.PageSettings.Margins.Right /= 2.54
-					End If
+					' The dialog has set the margins, so they are not scaled back.
+					bMetric = False
 				End If
 				
 			Catch exc As System.ComponentModel.Win32Exception
@@ -746,6 +740,15 @@ Public Class FormMain
 				
 			Catch exc As Exception
 				MsgBox("Error during the print operation: " & vbCrLf & exc.Message, MsgBoxStyle.Exclamation, "Error")
+			Finally
+				' Also when the dialog could not be shown, e.g. with no printer installed.
+				If bMetric Then
+					'convert back in 1/100 per inch
+					.PageSettings.Margins.Top /= 2.54
+					.PageSettings.Margins.Bottom /= 2.54
+					.PageSettings.Margins.Left /= 2.54
+					.PageSettings.Margins.Right /= 2.54
+				End If
 			End Try
 		End With
 		psd.Dispose()
