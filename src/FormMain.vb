@@ -342,7 +342,11 @@ Public Class FormMain
 		Try
 			dvSearch.RowFilter = rowFilterCriteria
 		Catch ex As Exception
+			' The view keeps a filter that failed, and would take the same one again without a check.
+			dvSearch.RowFilter = String.Empty
+			clearFoundSubstances()
 			MsgBox("frmMain.doSearch " & ex.ToString)
+			Exit Sub
 		End Try
 		' Mono's grid does not always follow a new filter, so the view is bound to it anew. Mono would
 		' leave the text box that a click opened in a cell on the screen with its old text, so the
