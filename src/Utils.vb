@@ -184,7 +184,7 @@ Module Utils
 		Try
 			Dim oKey As Microsoft.Win32.RegistryKey
 			oKey = rk.OpenSubKey(REG_PATH, True)
-			If Not oKey Is Nothing Then oKey.DeleteValue(name)
+			If Not oKey Is Nothing Then oKey.DeleteValue(name, False)
 			oKey.Close()
 		Catch ex As Exception
 
@@ -196,9 +196,8 @@ Module Utils
 			Dim oKey As Microsoft.Win32.RegistryKey
 			oKey = rk.OpenSubKey(REG_PATH, True)
 			If oKey Is Nothing Then Return Nothing
-			' A missing value ends in the Catch, so callers get Nothing both for a missing key and
-			' for a missing value.
-			Dim ret As String = oKey.GetValue(name).ToString
+			' Callers get Nothing both for a missing key and for a missing value.
+			Dim ret As String = CStr(oKey.GetValue(name))
 			oKey.Close()
 			Return ret
 
