@@ -46,8 +46,9 @@ Public Class Language
     'просматриваем все файлы *.elf в текущей директории
     Dim files As String() = System.IO.Directory.GetFiles(getLangDirectory(), "*.elf")
     For Each filename As String In files
+      Dim zf As ZipFile = Nothing
       Try
-        Dim zf As New ZipFile(filename)
+        zf = New ZipFile(filename)
         zf.Password = "YOUR_ARCHIVE_PASSWORD"
         Dim zenfo As ZipEntry = zf.GetEntry("language")
 
@@ -79,8 +80,10 @@ Public Class Language
         End If
         zsr.Close()
         zs.Close()
-        zf.Close()
       Catch e As Exception
+      Finally
+        ' A skipped pack is closed too, so its file is not kept locked.
+        If Not zf Is Nothing Then zf.Close()
       End Try
     Next
   End Sub
@@ -231,11 +234,14 @@ Public Class Language
       f = New ZipFile(m_path)
     End If
     f.Password = "YOUR_ARCHIVE_PASSWORD"
-    Dim sr As New StreamReader(f.GetInputStream(f.GetEntry(name)))
-    Dim content As String = sr.ReadToEnd
-    sr.Close()
-    f.Close()
-    Return content
+    Try
+      Dim sr As New StreamReader(f.GetInputStream(f.GetEntry(name)))
+      Dim content As String = sr.ReadToEnd
+      sr.Close()
+      Return content
+    Finally
+      f.Close()
+    End Try
   End Function
 
 
