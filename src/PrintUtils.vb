@@ -272,11 +272,12 @@ Module PrintUtils
       sbLine.Append(" ").Append(word(i))
     End While
 
-    ' insert remaining elements
+    ' insert remaining elements, each after a line break but the first when no word was left
+    ' over, so an empty line is kept
     i = 0
     While i + 1 < arrLine.Length
       i += 1
-      If sbLine.Length > 0 Then sbLine.Append(vbCrLf)
+      If sbLine.Length > 0 OrElse i > 1 Then sbLine.Append(vbCrLf)
       sbLine.Append(arrLine(i))
     End While
 
@@ -302,6 +303,10 @@ Module PrintUtils
 
   Friend Sub beginPrint(ByVal settings As System.Drawing.Printing.PageSettings)
 
+    ' The fonts of the previous print run are released first.
+    If Not fontText Is Nothing Then fontText.Dispose()
+    If Not fontTextBold Is Nothing Then fontTextBold.Dispose()
+    If Not fontTextBig Is Nothing Then fontTextBig.Dispose()
     fontText = New Font(FormMain.mainform.Font.FontFamily, m_fontSize, FontStyle.Regular)
     fontTextBold = New Font(FormMain.mainform.Font.FontFamily, m_fontSize, FontStyle.Bold)
     fontTextBig = New Font(FormMain.mainform.Font.FontFamily, m_fontSize + 2, FontStyle.Bold)
