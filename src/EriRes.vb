@@ -300,7 +300,7 @@ Friend Class EriRes
         Dim tvalue As Integer
         Dim drow As DataRow
         Dim needDescription As Boolean = Language.dataLanguage.isNeedEnglishName
-        Dim descriptionNoTitle As String = Language.getInterfaceString(85)
+        Dim descriptionNoTitle As String = Language.getInterfaceString(IS_Yes)
 
         Do
             v = r.ReadLine()
@@ -366,13 +366,13 @@ Friend Class EriRes
         ' A zero-width column keeps the leading column hidden. It is mapped to the title id, as
         ' Mono fails on a second header click (sorting) when a column is unmapped.
         initGridColumn(ts, "i", "", 0)
-        initGridColumn(ts, "n", Language.getInterfaceString(63), 35)
-        initGridColumn(ts, "tr", Language.getInterfaceString(79), 165)
-        initGridColumn(ts, "h", Language.getInterfaceString(80), 26)
-        initGridColumn(ts, "l", Language.getInterfaceString(81), 60)
-        initGridColumn(ts, "ac", Language.getInterfaceString(82), 96)
-        initGridColumn(ts, "r", Language.getInterfaceString(83), 28)
-        initGridColumn(ts, "d", Language.getInterfaceString(84), 38)
+        initGridColumn(ts, "n", Language.getInterfaceString(IS_UN_Number), 35)
+        initGridColumn(ts, "tr", Language.getInterfaceString(IS_Substance_Name), 165)
+        initGridColumn(ts, "h", Language.getInterfaceString(IS_HIN1), 26)
+        initGridColumn(ts, "l", Language.getInterfaceString(IS_ADR_Label1), 60)
+        initGridColumn(ts, "ac", Language.getInterfaceString(IS_ADR_Classification), 96)
+        initGridColumn(ts, "r", Language.getInterfaceString(IS_ERIC1), 28)
+        initGridColumn(ts, "d", Language.getInterfaceString(IS_Default), 38)
 
         dgSearch.TableStyles.Add(ts)
         Return ds.Tables("ts").DefaultView
@@ -388,7 +388,7 @@ Friend Class EriRes
     Friend Shared Sub reloadDefaultString()
         Dim dr As DataRowCollection = ds.Tables(0).Rows
         Dim drow As DataRow
-        Dim descriptionNoTitle As String = Language.getInterfaceString(85)
+        Dim descriptionNoTitle As String = Language.getInterfaceString(IS_Yes)
         For Each drow In dr
             If Len(drow.Item("d")) > 0 Then drow.Item("d") = descriptionNoTitle
         Next

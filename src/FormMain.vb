@@ -49,7 +49,7 @@ Public Class FormMain
 	End Sub
 	
 	Private Sub initDataCont()
-		setStatus(Language.getInterfaceString(174))
+		setStatus(Language.getInterfaceString(IS_Loading_formats___))
 		dvSearch = EriRes.initSubstances(dgSearch)
 		' A click in a cell hands the input to the column's text box, so the second click of a
 		' double-click and the keys after it arrive there instead of at the grid.
@@ -62,10 +62,10 @@ Public Class FormMain
 		dvSearch.AllowEdit = False
 		dvSearch.AllowNew = False
 		
-		setStatus(Language.getInterfaceString(175))
+		setStatus(Language.getInterfaceString(IS_Loading_Strings___))
 		
 		EriRes.loadSentences(True)
-		setStatus(Language.getInterfaceString(176))
+		setStatus(Language.getInterfaceString(IS_Loading_Substances___))
 		EriRes.loadSubstances()
 		dgSearch.DataSource = dvSearch
 		setStatus("Enabling Interface...")
@@ -177,15 +177,15 @@ Public Class FormMain
 		' Sentences and substances reload before the card is refreshed from them.
 		cbName.Text = String.Empty
 		m_FormCard.Enabled = False
-		setStatus(Language.getInterfaceString(173))
+		setStatus(Language.getInterfaceString(IS_Loading_Titles_list___))
 		
 		EriRes.initTitleCombo(cbName.Items)
 		
-		setStatus(Language.getInterfaceString(175))
+		setStatus(Language.getInterfaceString(IS_Loading_Strings___))
 		EriRes.loadSentences(False)
-		setStatus(Language.getInterfaceString(176))
+		setStatus(Language.getInterfaceString(IS_Loading_Substances___))
 		EriRes.reloadSubstances()
-		setStatus(Language.getInterfaceString(59))
+		setStatus(Language.getInterfaceString(IS_Ready))
 		
 		' The open card is rebuilt only after the substances have reloaded, so it shows the new
 		' data language.
@@ -198,7 +198,7 @@ Public Class FormMain
 		dgSearch.Visible = False
 		dgSearch.Enabled = False
 		m_lastSearchString = String.Empty
-		setStatus(Language.getInterfaceString(59))
+		setStatus(Language.getInterfaceString(IS_Ready))
 	End Sub
 	
 	Private Sub btnReset_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnReset.Click
@@ -227,7 +227,7 @@ Public Class FormMain
 		' initDataCont has finished.
 		If Not m_isDataLoaded Then
 			clearFoundSubstances()
-			setStatus(Language.getInterfaceString(169))
+			setStatus(Language.getInterfaceString(IS_Please_wait_while_data_loads))
 			Exit Sub
 		End If
 		
@@ -268,7 +268,7 @@ Public Class FormMain
 				i = Int32.Parse(Trim(cbNumber.Text))
 			Catch ex As Exception
 				clearFoundSubstances()
-				MsgBox(Language.getInterfaceString(179), MsgBoxStyle.Exclamation, "LandaNex")
+				MsgBox(Language.getInterfaceString(IS_Only_integer_can_be_used_as_UN_Number_), MsgBoxStyle.Exclamation, "LandaNex")
 				btnSearch.Focus()
 				Exit Sub
 			End Try
@@ -302,9 +302,9 @@ Public Class FormMain
 				' accepted by the DataView filter syntax. A leading "*" or "%" passes and turns
 				' the prefix match into a contains match, e.g. "*ACID" becomes tz like '*ACID*'.
 				If InStrRev(rowFilterCriteria, "*") > 1 Then
-					t = Language.getInterfaceString(180)
+					t = Language.getInterfaceString(IS_Wildcard_ast_can_be_used_only_as_first_character_in_Substance_name_)
 				ElseIf InStrRev(rowFilterCriteria, "%") > 1 Then
-					t = Language.getInterfaceString(181)
+					t = Language.getInterfaceString(IS_Wildcard_perc_can_be_used_only_as_first_character_in_Substance_name_)
 				End If
 				If t.Length > 0 Then
 					clearFoundSubstances()
@@ -323,7 +323,7 @@ Public Class FormMain
 		
 		If rowFilterCriteria.Length = 0 Then
 			clearFoundSubstances()
-			setStatus(Language.getInterfaceString(89))
+			setStatus(Language.getInterfaceString(IS_Please_select_at_least_one_search_criteria))
 			Exit Sub
 		End If
 		
@@ -380,12 +380,12 @@ Public Class FormMain
 	Private Function getRecordsCountMessage(ByVal num As Int32) As String
 		Select Case num
 			Case 0
-				Return Language.getInterfaceString(183)
+				Return Language.getInterfaceString(IS_No_substances_matched_your_criteria_have_been_found)
 			Case 1
-				Return Language.getInterfaceString(92)
+				Return Language.getInterfaceString(IS_1_Record_found)
 			Case Else
 				' "%%" in the template is replaced by the count, e.g. 12 gives "12" in its place.
-				Return Language.getInterfaceString(182).Replace("%%", num.ToString)
+				Return Language.getInterfaceString(IS____substances_found).Replace("%%", num.ToString)
 		End Select
 	End Function
 	
@@ -424,17 +424,17 @@ Public Class FormMain
 	End Sub
     Friend Sub updateInterface()
         updateControlsText(Me)
-        mnuAbout.Text = Language.getInterfaceString(76)
-        mnuDataLanguage.Text = Language.getInterfaceString(74)
-        mnuDisclaimer.Text = Language.getInterfaceString(50)
-        mnuExit.Text = Language.getInterfaceString(71)
-        mnuFile.Text = Language.getInterfaceString(65)
-        mnuHelp.Text = Language.getInterfaceString(75)
-        mnuInterfaceLanguage.Text = Language.getInterfaceString(73)
-        mnuLanguage.Text = Language.getInterfaceString(72)
-        mnuPrint.Text = Language.getInterfaceString(69)
-        mnuPrintSetup.Text = Language.getInterfaceString(70)
-        mnuUpdates.Text = Language.getInterfaceString(67)
+        mnuAbout.Text = Language.getInterfaceString(IS_About_)
+        mnuDataLanguage.Text = Language.getInterfaceString(IS_Data_language)
+        mnuDisclaimer.Text = Language.getInterfaceString(IS_Disclaimer)
+        mnuExit.Text = Language.getInterfaceString(IS_Exit)
+        mnuFile.Text = Language.getInterfaceString(IS_File)
+        mnuHelp.Text = Language.getInterfaceString(IS_Help)
+        mnuInterfaceLanguage.Text = Language.getInterfaceString(IS_Interface_language)
+        mnuLanguage.Text = Language.getInterfaceString(IS_Language)
+        mnuPrint.Text = Language.getInterfaceString(IS_Print___)
+        mnuPrintSetup.Text = Language.getInterfaceString(IS_Print_Setup___)
+        mnuUpdates.Text = Language.getInterfaceString(IS_Update_Database)
 
         ' Header texts are looked up by column mapping name. Columns not listed keep their text.
         If dgSearch.TableStyles.Count > 0 Then
@@ -443,13 +443,13 @@ Public Class FormMain
                 Dim dtg As DataGridTextBoxColumn = e.Current
                 Dim w As Int32 = 0
                 Select Case dtg.MappingName
-                    Case "n" : w = 63
-                    Case "tr" : w = 79
-                    Case "h" : w = 61
-                    Case "l" : w = 62
-                    Case "ac" : w = 82
-                    Case "r" : w = 60
-                    Case "d" : w = 84
+                    Case "n" : w = IS_UN_Number
+                    Case "tr" : w = IS_Substance_Name
+                    Case "h" : w = IS_HIN
+                    Case "l" : w = IS_ADR_Label
+                    Case "ac" : w = IS_ADR_Classification
+                    Case "r" : w = IS_ERIC
+                    Case "d" : w = IS_Default
                     Case Else : w = 0
                 End Select
                 If w > 0 Then dtg.HeaderText = Language.getInterfaceString(w)
@@ -461,7 +461,7 @@ Public Class FormMain
             dgSearch.Refresh()
             setStatus(getRecordsCountMessage(dvSearch.Count))
         Else
-            setStatus(Language.getInterfaceString(59))
+            setStatus(Language.getInterfaceString(IS_Ready))
         End If
 
         cbName.Text = String.Empty
@@ -610,15 +610,15 @@ Public Class FormMain
 		' Disabled here rather than in the designer: under Mono the controls of a form created
 		' disabled never take mouse input, even after the form is enabled.
 		Me.Enabled = False
-		setStatus(Language.getInterfaceString(150))
+		setStatus(Language.getInterfaceString(IS_Loading_Controls___))
 		initData()
 	End Sub
 	
 	Private Sub Timer2_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles Timer2.Tick
 		Timer2.Enabled = False
-		setStatus(Language.getInterfaceString(176))
+		setStatus(Language.getInterfaceString(IS_Loading_Substances___))
 		initDataCont()
-		setStatus(Language.getInterfaceString(59))
+		setStatus(Language.getInterfaceString(IS_Ready))
     End Sub
 	
 	Private Sub mnuPrint_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuPrint.Click
@@ -660,7 +660,7 @@ Public Class FormMain
 					.Document = pDoc
 					.MinimumSize = New Size(400, 300)
 					.Icon = New FormUtil().Icon
-					.Text = Language.getInterfaceString(95)
+					.Text = Language.getInterfaceString(IS_Prinodor_LandaNex_Offline___Print_Preview)
 					.Name = "PrintPreviewDialog"
 					' Manual, or showing the dialog moves it away from its saved place.
 					.StartPosition = FormStartPosition.Manual

@@ -78,7 +78,7 @@ Friend Module Harness
     ''' Waits until both load timers have run: the form is enabled and the status reads Ready.
     ''' </summary>
     Sub waitLoaded()
-        waitFor(Function() CBool(ui(Function() FormMain.mainform.Enabled AndAlso status() = Language.getInterfaceString(59))), "data loaded")
+        waitFor(Function() CBool(ui(Function() FormMain.mainform.Enabled AndAlso status() = Language.getInterfaceString(IS_Ready))), "data loaded")
     End Sub
 
     Private Sub stopProgram()

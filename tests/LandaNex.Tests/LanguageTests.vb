@@ -146,7 +146,7 @@ Public Class LanguageTests
         ' English stays the built-in pack, not the one that takes its name.
         Assert.True(Language.setInterfaceLanguage("Deutsch"))
         Assert.True(Language.setInterfaceLanguage("English"))
-        Assert.Equal("Find Now", Language.getInterfaceString(58))
+        Assert.Equal("Find Now", Language.getInterfaceString(IS_Find_Now))
     End Sub
 
     <Fact>
