@@ -242,8 +242,7 @@ Friend Class EriRes
             v = r.ReadLine()
             If Not IsNothing(v) Then
                 Dim ss() As String = Split(v, "|")
-                Dim t As String = ss(1)
-                eTitles(CInt(ss(0))) = t
+                eTitles(CInt(ss(0))) = ss(1)
             End If
             lineNo += 1
             If lineNo Mod 200 = 0 Then
@@ -263,7 +262,7 @@ Friend Class EriRes
         If (Language.dataLanguage Is Language.ENGLISH Or Language.dataLanguage.isNeedEnglishName) And Not eTitlesInited Then initEnglishNames()
 
         Dim r As StringReader = Utils.getStringReader("title.txt", Language.dataLanguage)
-        Dim csearch As Object = Language.dataLanguage.isCustomSearchString
+        Dim customSearch As Boolean = Language.dataLanguage.isCustomSearchString
         Dim v As String
         Do
             v = r.ReadLine()
@@ -275,7 +274,7 @@ Friend Class EriRes
                 cc.Add(t)
                 ' Languages with custom search read a prepared search form from the third field.
                 ' Otherwise the title is masked by getSearchString.
-                If CBool(csearch) Then
+                If customSearch Then
                     t = ss(2)
                 Else
                     t = getSearchString(t)
@@ -299,8 +298,8 @@ Friend Class EriRes
         Dim v As String
         Dim tvalue As Integer
         Dim drow As DataRow
-        Dim needDescription As Boolean = Language.dataLanguage.isNeedEnglishName
-        Dim descriptionNoTitle As String = Language.getInterfaceString(IS_Yes)
+        Dim needEnglishName As Boolean = Language.dataLanguage.isNeedEnglishName
+        Dim defaultText As String = Language.getInterfaceString(IS_Yes)
 
         Do
             v = r.ReadLine()
@@ -313,11 +312,11 @@ Friend Class EriRes
                 tvalue = CInt(ss(0))
                 drow.Item("t") = aTitles(tvalue)
                 drow.Item("tz") = sTitles(tvalue)
-                ' Any non-empty description is replaced by interface string 85, and empty ones
+                ' Any non-empty description is replaced by the IS_Yes text, and empty ones
                 ' stay empty.
-                If Len(drow.Item("d")) > 0 Then drow.Item("d") = descriptionNoTitle
+                If Len(drow.Item("d")) > 0 Then drow.Item("d") = defaultText
 
-                If needDescription Then
+                If needEnglishName Then
                     ' For example, a title "X" with English name "Y" shows as "X (Y)".
                     drow.Item("tr") = aTitles(tvalue) & " (" & eTitles(tvalue) & ")"
                 Else
@@ -341,11 +340,9 @@ Friend Class EriRes
 
             If Not IsNothing(v) Then
                 Dim ss() As String = Split(v, "|")
-                Dim k As String = ss(0)
-                Dim val As String = ss(1)
                 ' On the first load, items are appended without lookup. Later loads overwrite
                 ' existing keys in place.
-                updateString(k, val, firstTime)
+                updateString(ss(0), ss(1), firstTime)
             End If
             lineNo += 1
             If lineNo Mod 100 = 0 Then showProgress()
@@ -354,10 +351,10 @@ Friend Class EriRes
     End Sub
     Friend Shared Function initSubstances(ByRef dgSearch As DataGrid) As DataView
         Application.DoEvents()
-        Dim sss As XmlTextReader = New XmlTextReader(Utils.getStringReader("subst.xsd"))
+        Dim schemaReader As XmlTextReader = New XmlTextReader(Utils.getStringReader("subst.xsd"))
 
-        ds.ReadXmlSchema(sss)
-        sss.Close()
+        ds.ReadXmlSchema(schemaReader)
+        schemaReader.Close()
 
         dgSearch.RowHeadersVisible = False
         Dim ts As New DataGridTableStyle
@@ -388,9 +385,9 @@ Friend Class EriRes
     Friend Shared Sub reloadDefaultString()
         Dim dr As DataRowCollection = ds.Tables(0).Rows
         Dim drow As DataRow
-        Dim descriptionNoTitle As String = Language.getInterfaceString(IS_Yes)
+        Dim defaultText As String = Language.getInterfaceString(IS_Yes)
         For Each drow In dr
-            If Len(drow.Item("d")) > 0 Then drow.Item("d") = descriptionNoTitle
+            If Len(drow.Item("d")) > 0 Then drow.Item("d") = defaultText
         Next
     End Sub
     ''' <summary>
@@ -403,14 +400,14 @@ Friend Class EriRes
         Dim dr As DataRowCollection = ds.Tables(0).Rows
         Dim drow As DataRow
         Dim tvalue As Integer
-        Dim needDescription As Boolean = Language.dataLanguage.isNeedEnglishName
+        Dim needEnglishName As Boolean = Language.dataLanguage.isNeedEnglishName
 
         For Each drow In dr
             tvalue = CInt(drow.Item(0)) 'item("n") will be changed, so, use ordinal
             Dim s As String = aTitles(tvalue)
             drow.Item("t") = s
             drow.Item("tz") = sTitles(tvalue)
-            If needDescription Then
+            If needEnglishName Then
                 drow.Item("tr") = s & " (" & eTitles(tvalue) & ")"
             Else
                 drow.Item("tr") = s

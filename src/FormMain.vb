@@ -441,18 +441,18 @@ Public Class FormMain
             Dim e As IEnumerator = dgSearch.TableStyles(0).GridColumnStyles.GetEnumerator()
             While e.MoveNext()
                 Dim dtg As DataGridTextBoxColumn = e.Current
-                Dim w As Int32 = 0
+                Dim headerStringId As Int32 = 0
                 Select Case dtg.MappingName
-                    Case "n" : w = IS_UN_Number
-                    Case "tr" : w = IS_Substance_Name
-                    Case "h" : w = IS_HIN
-                    Case "l" : w = IS_ADR_Label
-                    Case "ac" : w = IS_ADR_Classification
-                    Case "r" : w = IS_ERIC
-                    Case "d" : w = IS_Default
-                    Case Else : w = 0
+                    Case "n" : headerStringId = IS_UN_Number
+                    Case "tr" : headerStringId = IS_Substance_Name
+                    Case "h" : headerStringId = IS_HIN
+                    Case "l" : headerStringId = IS_ADR_Label
+                    Case "ac" : headerStringId = IS_ADR_Classification
+                    Case "r" : headerStringId = IS_ERIC
+                    Case "d" : headerStringId = IS_Default
+                    Case Else : headerStringId = 0
                 End Select
-                If w > 0 Then dtg.HeaderText = Language.getInterfaceString(w)
+                If headerStringId > 0 Then dtg.HeaderText = Language.getInterfaceString(headerStringId)
             End While
             'reload standard expression
             EriRes.reloadDefaultString()
