@@ -23,14 +23,14 @@ Public Class Language
   Private Shared lang_col As New Hashtable
   Private Shared interfaceStrings(200) As String
 
-  Private Sub New(ByVal name As String, ByVal path As String, ByVal isDataSupported As Boolean, ByVal isInterfaceSupported As Boolean, ByVal isRightToLeft As Boolean, ByVal isCustomSearchString As Boolean, ByVal isEnglishNameCopy As Boolean, ByVal isUseReplacementSearch As Boolean)
+  Private Sub New(ByVal name As String, ByVal path As String, ByVal isDataSupported As Boolean, ByVal isInterfaceSupported As Boolean, ByVal isRightToLeft As Boolean, ByVal isCustomSearchString As Boolean, ByVal isNeedEnglishName As Boolean, ByVal isUseReplacementSearch As Boolean)
     m_name = name
     m_isDataSupported = isDataSupported
     m_isInterfaceSupported = isInterfaceSupported
     m_path = path
     m_isRightToLeft = isRightToLeft
     m_isCustomSearchString = isCustomSearchString
-    m_isNeedEnglishName = isEnglishNameCopy
+    m_isNeedEnglishName = isNeedEnglishName
     m_isUseReplacementSearch = isUseReplacementSearch
   End Sub
 
@@ -61,19 +61,19 @@ Public Class Language
         Dim l_str() As String = str.Split("|"c)
 
         If l_str(3) = "1" Then
-          Dim l_title As Boolean = False
-          Dim l_diacritic As Boolean = False
+          Dim l_rightToLeft As Boolean = False
+          Dim l_customSearch As Boolean = False
+          Dim l_englishName As Boolean = False
           Dim l_replacement As Boolean = False
-          Dim l_english As Boolean = False
 
           ' Flags are numeric, and any value above zero counts as set. A non-numeric value throws
           ' and the pack is skipped.
-          If l_str.Length() > 4 Then l_title = CDbl(l_str(4)) > 0
-          If l_str.Length() > 5 Then l_diacritic = CDbl(l_str(5)) > 0
-          If l_str.Length() > 6 Then l_replacement = CDbl(l_str(6)) > 0
-          If l_str.Length() > 7 Then l_english = CDbl(l_str(7)) > 0
+          If l_str.Length() > 4 Then l_rightToLeft = CDbl(l_str(4)) > 0
+          If l_str.Length() > 5 Then l_customSearch = CDbl(l_str(5)) > 0
+          If l_str.Length() > 6 Then l_englishName = CDbl(l_str(6)) > 0
+          If l_str.Length() > 7 Then l_replacement = CDbl(l_str(7)) > 0
 
-          Dim new_lang As New Language(l_str(0), filename, CDbl(l_str(1)) > 0, CDbl(l_str(2)) > 0, l_title, l_diacritic, l_replacement, l_english)
+          Dim new_lang As New Language(l_str(0), filename, CDbl(l_str(1)) > 0, CDbl(l_str(2)) > 0, l_rightToLeft, l_customSearch, l_englishName, l_replacement)
           ' Hashtable.Add throws on a duplicate name, so a second pack with an existing name,
           ' including "English", is skipped.
           lang_col.Add(new_lang.name, new_lang)
