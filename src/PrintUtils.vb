@@ -159,12 +159,12 @@ Module PrintUtils
         ' previous value is enough to drop duplicates.
         Dim drvtmp As DataView = getDataview(String.Empty, "r")
         Dim alResult As New ArrayList
-        Dim currentERi As String = Nothing
+        Dim currentEri As String = Nothing
         Dim eriVal As String
         For i As Integer = 0 To drvtmp.Count - 1
           eriVal = CType(drvtmp.Item(i).Item("r"), String)
-          If eriVal <> currentERi Then
-            currentERi = eriVal
+          If eriVal <> currentEri Then
+            currentEri = eriVal
             alResult.Add(eriVal)
           End If
         Next
@@ -178,12 +178,12 @@ Module PrintUtils
         printMode = PRINT_MODE.modeEric
         Dim drvTmp As DataView = getDataview(searchStr, "r")
         Dim alResult As New ArrayList
-        Dim currentERi As String = Nothing
+        Dim currentEri As String = Nothing
         Dim eriVal As String
         For i As Integer = 0 To drvTmp.Count - 1
           eriVal = CType(drvTmp.Item(i).Item("r"), String)
-          If eriVal <> currentERi Then
-            currentERi = eriVal
+          If eriVal <> currentEri Then
+            currentEri = eriVal
             alResult.Add(eriVal)
           End If
         Next
@@ -394,8 +394,7 @@ Module PrintUtils
 
           ' eriList holds response codes; their resource text is a comma-separated list of
           ' instruction keys printed by printEri.
-          Dim strErics As String = getString(eriList(currentRowIndex))
-          eriStrings = Split(strErics, ",")
+          eriStrings = Split(getString(eriList(currentRowIndex)), ",")
 
         End If
 
@@ -423,8 +422,7 @@ Module PrintUtils
           initHeader(e.Graphics, substanceHeaderInfo)
           printSubstanceHeader(printDataView(currentRowIndex), e, substanceHeaderInfo)
 
-          Dim strErics As String = getString(CType(printDataView(currentRowIndex)("r"), String))
-          eriStrings = Split(strErics, ",")
+          eriStrings = Split(getString(CType(printDataView(currentRowIndex)("r"), String)), ",")
 
         End If
 
@@ -550,7 +548,7 @@ Module PrintUtils
     Dim br As Brush, f As Font, indent As Integer
     Dim sizeText As SizeF
     Dim i, j As Integer
-    Dim intent2 As Integer
+    Dim indentFirstLine As Integer
 
     If currentStringIndex = 0 Then
       text = getString("_ERI")
@@ -573,12 +571,12 @@ Module PrintUtils
         text = getString(strCurrentEri)
         If text = String.Empty Then GoTo cont
 
-        intent2 = 0
+        indentFirstLine = 0
 
         ' Keys starting with T are printed red and bold. Keys ending in 00 are section headings
         ' with half a line of space before them, first line at indent0 and continuation lines at
         ' indent2. All others are body text marked with an asterisk.
-        If strCurrentEri(0) = CType("T", Char) Then
+        If strCurrentEri(0) = "T"c Then
 
           indent = indent0
 
@@ -588,7 +586,7 @@ Module PrintUtils
         ElseIf Right(strCurrentEri, 2) = "00" Then
 
           indent = indent2
-          intent2 = indent0
+          indentFirstLine = indent0
 
           br = brushTextDarkBlue
           f = fontTextBold
@@ -604,7 +602,7 @@ Module PrintUtils
 
         End If
 
-        txt = splitString(e.Graphics, text, f, pageWidth - indent - 3, CType(IIf(intent2 > 0, pageWidth - intent2 - 3, 0), Integer))
+        txt = splitString(e.Graphics, text, f, pageWidth - indent - 3, CType(IIf(indentFirstLine > 0, pageWidth - indentFirstLine - 3, 0), Integer))
 
         ' check page end
         If curY + (txt.Length - 1) * lineHeight > pageBottom Then
@@ -619,10 +617,10 @@ Module PrintUtils
           bIsEri = False
         End If
         For j = 0 To txt.Length - 1
-          If j = 0 AndAlso intent2 > 0 Then
-            e.Graphics.DrawString(txt(j), f, br, CType(pageLeft + intent2, Single), CType(curY, Single))
+          If j = 0 AndAlso indentFirstLine > 0 Then
+            e.Graphics.DrawString(txt(j), f, br, pageLeft + indentFirstLine, curY)
           Else
-            e.Graphics.DrawString(txt(j), f, br, CType(pageLeft + indent, Single), CType(curY, Single))
+            e.Graphics.DrawString(txt(j), f, br, pageLeft + indent, curY)
           End If
           curY += lineHeight
         Next
@@ -665,15 +663,15 @@ cont:
           size = e.Graphics.MeasureString(val, fontText)
 
           If size.Width < pageWidth - indentHeaderValue Then
-            e.Graphics.DrawString(val, fontText, brushText, pageLeft + indentHeaderValue, CType(curY, Single))
+            e.Graphics.DrawString(val, fontText, brushText, pageLeft + indentHeaderValue, curY)
           Else
             ' there's overflow
             Dim valSplit As String() = splitString(e.Graphics, val, fontText, CInt(pageWidth - indentHeaderValue - 3), 0)
-            e.Graphics.DrawString(valSplit(0), fontText, brushText, pageLeft + indentHeaderValue, CType(curY, Single))
+            e.Graphics.DrawString(valSplit(0), fontText, brushText, pageLeft + indentHeaderValue, curY)
 
             For j As Integer = 1 To valSplit.Length - 1
               curY += CInt(size.Height)
-              e.Graphics.DrawString(valSplit(j), fontText, brushText, pageLeft + indentHeaderValue, CType(curY, Single))
+              e.Graphics.DrawString(valSplit(j), fontText, brushText, pageLeft + indentHeaderValue, curY)
             Next
           End If
 
