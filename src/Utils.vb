@@ -46,8 +46,6 @@ Module Utils
 				.Font = New Font(rtbCard.Font, FontStyle.Bold)
 				.Text = EriRes.getString("_Substance")
 				If i < .Width Then i = .Width
-				.Text = EriRes.getString("_Substance")
-				If i < .Width Then i = .Width
 				.Text = EriRes.getString("_UNNumber")
 				If i < .Width Then i = .Width
 				.Text = EriRes.getString("_HIN")
@@ -308,14 +306,14 @@ Module Utils
 			' A saved left is applied only if at least 50 px of the primary working area remains
 			' to its right, so the window cannot be restored off-screen. With a working-area right
 			' edge of 1920, lefts up to 1869 are accepted.
-			If i >= 0 AndAlso i < CType(System.Windows.Forms.Screen.PrimaryScreen.WorkingArea, Rectangle).Right - 50 Then
+			If i >= 0 AndAlso i < Screen.PrimaryScreen.WorkingArea.Right - 50 Then
 				frm.Left = i
 			End If
 		End If
 		s = getSetting(section & ".top")
 		If Not s Is Nothing Then
 			i = CInt(s)
-			If i >= 0 AndAlso i < CType(Screen.PrimaryScreen.WorkingArea, Rectangle).Bottom - 50 Then
+			If i >= 0 AndAlso i < Screen.PrimaryScreen.WorkingArea.Bottom - 50 Then
 				frm.Top = i
 			End If
 		End If
