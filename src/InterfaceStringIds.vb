@@ -1,11 +1,10 @@
 Option Explicit On
 
 ''' <summary>
-''' Members of a module are shared and, being Friend, reachable by bare name anywhere in this
-''' assembly. Const values are written into the calling code at compile time, so changing one
-''' changes every use of it. All values below are distinct and rise in order of declaration.
+''' Ids of the interface strings: the number before "^" on each line of a language pack's
+''' interface.txt.
 ''' </summary>
-Friend Module Module1
+Friend Module InterfaceStringIds
 
     ' database for this version of software (3.7)
     Friend Const LandanexDatabaseDate As String = "10-4-2015"
