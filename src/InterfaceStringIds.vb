@@ -18,20 +18,12 @@ Friend Module InterfaceStringIds
     Friend Const IS_For_information_about_PRINODOR_visit_ As Integer = 6
     Friend Const IS_For_futher_information_about_LandaNex__support_and_to_download_the_latest_database_visit_our_web_site_ As Integer = 7
     Friend Const IS_Prinodor_LandaNex_Offline As Integer = 8
-    ''' <summary>
-    ''' The values skip from 8 to 10. No constant here holds 9, so code that counts through the
-    ''' range one by one will meet values with no name.
-    ''' </summary>
     Friend Const IS_Database_updated_succesfully_ As Integer = 10
     Friend Const IS_New_database_date_ As Integer = 11
     Friend Const IS_Error_routine_initialization As Integer = 12
     Friend Const IS_Copying_existing_database As Integer = 13
     Friend Const IS_Error_copying_existing_database As Integer = 14
     Friend Const IS_Checking_copied_database As Integer = 15
-    ''' <summary>
-    ''' The suffix 1 only keeps this name apart from the one holding 14. The two are separate
-    ''' values, and one cannot stand in for the other.
-    ''' </summary>
     Friend Const IS_Error_copying_existing_database1 As Integer = 16
     Friend Const IS_Invalid_data As Integer = 17
     Friend Const IS_Error_opening_database As Integer = 18
@@ -58,18 +50,12 @@ Friend Module InterfaceStringIds
     Friend Const IS_Incompatible_format_of_data_file__import_stopped As Integer = 39
     Friend Const IS_The_data_in_selected_file_are_older_then_you_use_now__do_you_want_to_switch_using_it_anyway_ As Integer = 40
     Friend Const IS___1_lines_read____2_lines_skipped_           As Integer = 41
-    ''' <summary>
-    ''' 42 is skipped, so no constant holds it.
-    ''' </summary>
     Friend Const IS_The_database_could_not_be_opened_ As Integer = 43
     Friend Const IS_Critical_Error_ As Integer = 44
     Friend Const IS_Card___1__of___2 As Integer = 45
     Friend Const IS_Substance___1__of___2 As Integer = 46
     Friend Const IS_Are_you_sure_ As Integer = 47
     Friend Const IS_Rendering___ As Integer = 48
-    ''' <summary>
-    ''' 49 is skipped, as is 54 before value 55 further down.
-    ''' </summary>
     Friend Const IS_Disclaimer As Integer = 50
     Friend Const IS_Disclaimer_Text As Integer = 51
     Friend Const IS_I_agree As Integer = 52
@@ -96,15 +82,7 @@ Friend Module InterfaceStringIds
     Friend Const IS_Data_language As Integer = 74
     Friend Const IS_Help As Integer = 75
     Friend Const IS_About_ As Integer = 76
-    ''' <summary>
-    ''' The numbered copies (IS_Disclaimer1 here, IS_Disclaimer2 and IS_Disclaimer3 further down)
-    ''' each hold their own value, 77, 149 and 152. Changing one leaves the others alone.
-    ''' </summary>
     Friend Const IS_Disclaimer1 As Integer = 77
-    ''' <summary>
-    ''' 78 is separate from IS_UN_Number's 63 and IS_UN_Number2's 164. Pick the one whose value the
-    ''' caller expects, not the one whose name fits.
-    ''' </summary>
     Friend Const IS_UN_Number1 As Integer = 78
     Friend Const IS_Substance_Name As Integer = 79
     Friend Const IS_HIN1 As Integer = 80
@@ -128,9 +106,6 @@ Friend Module InterfaceStringIds
     Friend Const IS_on_the__s_on__s As Integer = 98
     Friend Const IS_Now_printing_Page__d_of__e As Integer = 99
     Friend Const IS_Whole_Page___Page_Width___Two_Pages___Thumbnail As Integer = 100
-    ''' <summary>
-    ''' 101 is skipped between the values 100 and 102.
-    ''' </summary>
     Friend Const IS_Print_Selection As Integer = 102
     Friend Const IS_Preview As Integer = 103
     Friend Const IS_Setup___ As Integer = 104
@@ -143,17 +118,10 @@ Friend Module InterfaceStringIds
     Friend Const IS_All_LandaNex_per_substance As Integer = 111
     Friend Const IS_All_LandaNex As Integer = 112
     Friend Const IS_Complete_list_of_substance_data As Integer = 113
-    ''' <summary>
-    ''' Four Cancel identifiers exist: 97, 114, 116 and the later 124. They are kept apart only by
-    ''' their suffix and value.
-    ''' </summary>
     Friend Const IS_Cancel1 As Integer = 114
     Friend Const IS_Print As Integer = 115
     Friend Const IS_Cancel2 As Integer = 116
     Friend Const IS_Preparing___ As Integer = 117
-    ''' <summary>
-    ''' 118 is skipped, and 121 is skipped further down before 122.
-    ''' </summary>
     Friend Const IS_Importing_Data As Integer = 119
     Friend Const IS_Stop As Integer = 120
     Friend Const IS_Update_Database1 As Integer = 122
@@ -166,30 +134,17 @@ Friend Module InterfaceStringIds
     Friend Const IS_On_Windows_NT__Windows_2000__Windows_XP_user_should_have_administrative_privileges_to_update_database_ As Integer = 129
     Friend Const IS_Warning_ As Integer = 130
     Friend Const IS_Your_Database_Date_ As Integer = 131
-    ''' <summary>
-    ''' The values jump from 131 to 134, so 132 and 133 have no constant.
-    ''' </summary>
     Friend Const IS_No_Substances_have_been_selected_ As Integer = 134
     Friend Const IS_Card_could_not_be_shown_for_administrative_reasons_ As Integer = 135
     Friend Const IS_Please_contact_Garmerex_ As Integer = 136
     Friend Const IS_Application_not_registered_ As Integer = 137
-    ''' <summary>
-    ''' The suffix 4 does not count earlier copies: no IS_ADR_Classification3 exists, and this holds
-    ''' 138 next to 82 and 159.
-    ''' </summary>
     Friend Const IS_ADR_Classification4 As Integer = 138
     Friend Const IS_Developed_by_Garmerex_Automatisering_B_V_ As Integer = 139
     Friend Const IS_Version______ As Integer = 140
-    ''' <summary>
-    ''' 141 is skipped, as is 146 before value 147.
-    ''' </summary>
     Friend Const IS_Show_Both As Integer = 142
     Friend Const IS_ERI_only As Integer = 143
     Friend Const IS_Substance_only As Integer = 144
     Friend Const IS_Font_Size As Integer = 145
-    ''' <summary>
-    ''' This is apart from IS_I_agree at 52, just as IS_I_disagree1 at 148 is apart from 53.
-    ''' </summary>
     Friend Const IS_I_agree1 As Integer = 147
     Friend Const IS_I_disagree1 As Integer = 148
     Friend Const IS_Disclaimer2 As Integer = 149
@@ -221,10 +176,6 @@ Friend Module InterfaceStringIds
     Friend Const IS_Loading_Strings___ As Integer = 175
     Friend Const IS_Loading_Substances___ As Integer = 176
     Friend Const IS_Loading_Sources___ As Integer = 177
-    ''' <summary>
-    ''' This repeats IS_Please_select_at_least_one_search_criteria by name but holds 178 rather than
-    ''' 89.
-    ''' </summary>
     Friend Const IS_Please_select_at_least_one_search_criteria1 As Integer = 178
     Friend Const IS_Only_integer_can_be_used_as_UN_Number_ As Integer = 179
     Friend Const IS_Wildcard_ast_can_be_used_only_as_first_character_in_Substance_name_ As Integer = 180
