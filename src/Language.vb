@@ -50,9 +50,9 @@ Public Class Language
       Try
         zf = New ZipFile(filename)
         zf.Password = "YOUR_ARCHIVE_PASSWORD"
-        Dim zenfo As ZipEntry = zf.GetEntry("language")
+        Dim languageEntry As ZipEntry = zf.GetEntry("language")
 
-        Dim zs As Stream = zf.GetInputStream(zenfo)
+        Dim zs As Stream = zf.GetInputStream(languageEntry)
         Dim zsr As StreamReader = New StreamReader(zs)
         Dim str As String = zsr.ReadLine
         ' The first line is pipe-separated: name|data flag|interface flag|listed flag, then up to
