@@ -339,6 +339,14 @@ Public Class FormMain
 		foundRecords = 0
 		Cursor.Current = Cursors.WaitCursor
 		
+		' Mono's grid does not always follow a new filter, so the view is bound to it anew. It is unbound
+		' while the filter changes: a grid bound to no rows fails to move its current cell when rows come
+		' back, and then ignores every later move. Mono would leave the text box that a click opened in a
+		' cell on the screen with its old text, so the boxes are hidden first.
+		For Each dtg As DataGridTextBoxColumn In dgSearch.TableStyles(0).GridColumnStyles
+			dtg.TextBox.Hide()
+		Next
+		dgSearch.DataSource = Nothing
 		Try
 			dvSearch.RowFilter = rowFilterCriteria
 		Catch ex As Exception
@@ -348,13 +356,6 @@ Public Class FormMain
 			MsgBox("frmMain.doSearch " & ex.ToString)
 			Exit Sub
 		End Try
-		' Mono's grid does not always follow a new filter, so the view is bound to it anew. Mono would
-		' leave the text box that a click opened in a cell on the screen with its old text, so the
-		' boxes are hidden first.
-		For Each dtg As DataGridTextBoxColumn In dgSearch.TableStyles(0).GridColumnStyles
-			dtg.TextBox.Hide()
-		Next
-		dgSearch.DataSource = Nothing
 		dgSearch.DataSource = dvSearch
 		m_lastSearchString = rowFilterCriteria
 		

@@ -144,6 +144,10 @@ Public Class SearchTests
 
     Private Shared Sub card_()
         startLoaded()
+        ' A search with rows, one with none, then one with rows again: a click on the row of 1824,
+        ' the second row, and Return open its card.
+        search(name:="S")
+        search(name:="SZZZ")
         search(name:="SODIUM")
         Dim grid As DataGrid = CType(main("dgSearch"), DataGrid)
         Dim card As FormCard = FormMain.mainform.m_FormCard
@@ -152,6 +156,11 @@ Public Class SearchTests
                            waitFor(Function() CBool(ui(Function() card.Visible)), "the card")
                            Return CStr(ui(Function() control(card, "rtbCard").Text))
                        End Function
+        click(grid, cell(1))
+        Threading.Thread.Sleep(1000)
+        key("Return")
+        Assert.StartsWith("Substance" & vbTab & "SODIUM HYDROXIDE SOLUTION", cardText())
+        ui(Sub() card.Close())
         ' A double-click on the row of 1824, the second row.
         click(grid, cell(1), 2)
         Dim text As String = cardText()
